@@ -16,6 +16,8 @@ Public Class frmMain
     Dim Answer As MsgBoxResult
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Under Mono, setting ShowInTaskbar below recreates the handle and raises Load again.
+        If RecreatingHandle Then Exit Sub
         'Checks that if there are no extra arguements
         If Args.Length <= 1 Then
             'Load settings
@@ -74,14 +76,13 @@ Public Class frmMain
                     MsgBox("txtPrograms.Lines.Length = " & txtPrograms.Lines.Length)
                 End If
 
+                OnError = strSettings(13).Substring(11)
                 LoadFile(strSettingsPath & "FileNames.ini")
 
                 If Authentication = "ADMIN" Then
                     MsgBox("Files.Count = " & Files.Count)
                 End If
                 ProgramsIndicator = Files.Count
-
-                OnError = strSettings(12).Substring(11)
 
                 ' An empty list closes the form at once instead of waiting out the delay.
                 If ProgramsIndicator = 0 Then
