@@ -33,18 +33,16 @@ Public Class FormTests
 
     ''' <summary>
     ''' Runs the default frmMain as the main form until it closes, answering each message box
-    ''' with Answer and ending it after 20 s; Started, if given, is called once the form is loaded
+    ''' with Answer, for 20 s at most; Started, if given, is called once the form is loaded
     ''' </summary>
     Private Function RunForm(ByVal Args() As String, Optional ByVal Answer As DialogResult = DialogResult.No, Optional ByVal Started As Action(Of frmMain) = Nothing) As frmMain
         Dim Form As frmMain = Nothing
-        Dim Clock = Stopwatch.StartNew()
         Dim T As New Threading.Thread(
             Sub()
                 Form = Global.StartUp.My.MyProject.Forms.frmMain
                 Form.Args = Args
                 Dim Answerer As New Timer With {.Interval = 20, .Enabled = True}
                 AddHandler Answerer.Tick, Sub()
-                                              If Clock.ElapsedMilliseconds > 20000 Then Application.ExitThread()
                                               For Each Box As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                                   If Box.GetType().Name = "MessageBoxForm" AndAlso Box.Visible Then
                                                       Boxes.Add(CStr(Box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Box)))
@@ -57,12 +55,12 @@ Public Class FormTests
                 Answerer.Dispose()
             End Sub)
         T.SetApartmentState(Threading.ApartmentState.STA)
+        T.IsBackground = True
         T.Start()
-        T.Join()
+        Assert.True(T.Join(20000), "The form did not close")
         ' LoadFile leaves FileNames.ini open until its reader is collected.
         GC.Collect()
         GC.WaitForPendingFinalizers()
-        Assert.True(Clock.ElapsedMilliseconds < 20000, "The form did not close")
         Return Form
     End Function
 
