@@ -71,7 +71,7 @@ Public Class FormTests
 
     ''' <summary>The lines of the log, once the programs started have written them</summary>
     Private Function Log() As String()
-        Threading.Thread.Sleep(300)
+        Threading.Thread.Sleep(500)
         Return If(File.Exists(Work & "log"), File.ReadAllLines(Work & "log"), {})
     End Function
 
