@@ -54,9 +54,7 @@ Module modSettings
     ''' </summary>
     ''' <remarks>The caller reads the whole file ("ReadToEnd") from its first line, in place of the text.</remarks>
     Public Sub ReadToTextbox(ByVal FileName As String, ByVal Box As TextBox, ByVal ReadMode As String, ByVal Append As Boolean, ByVal FromLine As Integer, ByVal ShowErrors As Boolean)
-        Using rdr As New StreamReader(FileName)
-            Box.Text = rdr.ReadToEnd()
-        End Using
+        Box.Text = File.ReadAllText(FileName)
     End Sub
 
     ''' <summary>
