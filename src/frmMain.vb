@@ -172,6 +172,7 @@ L0:
             asd.ReadMember(ln, Me)
             Files.Add(asd)
         Loop
+        rdr.Close()
     End Sub
 
     Private Sub bwArgumentAutoRun_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwArgumentAutoRun.DoWork
@@ -191,7 +192,11 @@ L0:
             Else
                 prcProcess.StartInfo.Arguments = ""
             End If
-            prcProcess.Start()
+            Try
+                prcProcess.Start()
+            Catch ex As System.ComponentModel.Win32Exception
+                MsgBox("Cannot find the specified file: " & prcProcess.StartInfo.FileName & " with arguments: " & prcProcess.StartInfo.Arguments, MsgBoxStyle.Critical)
+            End Try
         Next
     End Sub
 

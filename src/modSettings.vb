@@ -68,7 +68,9 @@ Module modSettings
             If Part.IndexOfAny("*?".ToCharArray) < 0 Then
                 Found &= Part & Path.DirectorySeparatorChar
             Else
-                Dim Matches() As String = Directory.GetFileSystemEntries(If(Found = "", ".", Found), Part)
+                Dim Folder As String = If(Found = "", ".", Found)
+                If Not Directory.Exists(Folder) Then Return FileName
+                Dim Matches() As String = Directory.GetFileSystemEntries(Folder, Part)
                 If Matches.Length = 0 Then Return FileName
                 Array.Sort(Matches, StringComparer.Ordinal)
                 Found = Matches(0) & Path.DirectorySeparatorChar

@@ -58,9 +58,6 @@ Public Class FormTests
         T.IsBackground = True
         T.Start()
         Assert.True(T.Join(20000), "The form did not close")
-        ' LoadFile leaves FileNames.ini open until its reader is collected.
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
         Return Form
     End Function
 
@@ -156,7 +153,7 @@ Public Class FormTests
         Assert.Equal("/bin/true", Program.FileLocation)
         Assert.Null(Program.FileArguements)
         Assert.Throws(Of IndexOutOfRangeException)(Sub() Program.ReadMember("one", New frmMain With {.OnError = "Stop"}))
-        WriteFiles($"one{vbLf}two|{Work}record|a", "013OnError=GoTo")
+        WriteFiles($"two|{Work}record|a{vbLf}one", "013OnError=GoTo")
         Start(DialogResult.Yes)
         Assert.Empty(Log())
         Assert.Equal("007StartUp=False", File.ReadAllLines(Folder & "Settings.ini")(7))
@@ -173,7 +170,8 @@ Public Class FormTests
 
     <Fact>
     Sub CommandLineStartsEachPairAndExits()
-        RunForm({"StartUp.exe", Work & "rec*", "one two", Work & "record", "none", Work & "record"})
+        RunForm({"StartUp.exe", Work & "rec*", "one two", "/nowhere/pro?", "x", Work & "record", "none", Work & "record"})
         Assert.Equal({Work & "record one two", Work & "record ", Work & "record "}, Log())
+        Assert.Equal({"Cannot find the specified file: /nowhere/pro? with arguments: x"}, Boxes)
     End Sub
 End Class
