@@ -103,15 +103,15 @@ Public Class frmMain
     End Sub
 
     Sub SetFile(ByVal FileStats As clsPrograms)
-        ' Any error, such as FileStats being Nothing, jumps to L0 and closes the form.
-        On Error GoTo L0
+        ' Any error, such as FileStats being Nothing, jumps to OnError_Handle and closes the form.
+        On Error GoTo OnError_Handle
 
         ArxioName = FileStats.FileName
         ArxioLocation = FileStats.FileLocation
         ArxioArguement = FileStats.FileArguements
         Exit Sub
 
-L0:
+OnError_Handle:
         MsgBox("A critical Error occurred during _SetFile(ByVal File As File) and program cannot continue. Please inform me via email at support@mail.example", MsgBoxStyle.Critical)
         Me.Close()
     End Sub
