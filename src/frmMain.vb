@@ -161,8 +161,7 @@ OnError_Handle:
 
     Private Sub LoadFile(ByVal filename As String)
 
-        Dim s = File.OpenRead(filename)
-        Dim rdr = New StreamReader(s)
+        Dim rdr = New StreamReader(File.OpenRead(filename))
         Dim ln As String
 
         ' Every line, including blank ones, becomes an entry and adds a timer tick.
