@@ -167,9 +167,9 @@ OnError_Handle:
         ' Every line, including blank ones, becomes an entry and adds a timer tick.
         Do While (rdr.EndOfStream <> True)
             ln = rdr.ReadLine()
-            Dim asd As New clsPrograms
-            asd.ReadMember(ln, Me)
-            Files.Add(asd)
+            Dim Program As New clsPrograms
+            Program.ReadMember(ln, Me)
+            Files.Add(Program)
         Loop
         rdr.Close()
     End Sub
