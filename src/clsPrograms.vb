@@ -48,8 +48,8 @@ Public Class clsPrograms
         ' Keeps the success path from falling into the handler.
         Exit Sub
 OnError_Handle:
-        Dim i = MsgBox("A critical error occured forcing the program to stop. Do you wish to remove the program from startup?", MsgBoxStyle.YesNo)
-        If (i = MsgBoxResult.Yes) Then
+        Dim answer = MsgBox("A critical error occured forcing the program to stop. Do you wish to remove the program from startup?", MsgBoxStyle.YesNo)
+        If (answer = MsgBoxResult.Yes) Then
             'Remove the program from running
             strSettings(7) = "007StartUp=False"
             WriteSettings("ClsPrograms: ReadMember: ErrorHandle")
