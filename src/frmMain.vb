@@ -120,7 +120,7 @@ OnError_Handle:
         ' The bar starts at 1 and ends at 50, so the delay is 49 ticks. With a 3000 ms interval
         ' that is about 147 seconds.
         pb.Value += 1
-        If pb.Value >= 50 Then
+        If pb.Value >= pb.Maximum Then
             lblProg.Visible = True
             tmrStartDelay.Enabled = False
             tmrRun.Enabled = True
