@@ -52,7 +52,7 @@ Public Class frmMain
             run = CBool(strSettings(7).Substring(11))
 
             If Authentication = "ADMIN" Then
-                MsgBox("run=" & run & "")
+                MsgBox("run=" & run)
             End If
             If run = True Then
                 If strSettings(11).Substring(11) <> My.Application.Info.Version.ToString Then
